@@ -17,9 +17,9 @@ Namespace Global.ZenvaVex.Database
         Public Function gfnc_getDataTable(ByVal strSQL As String) As DataTable
             Dim objTable As New DataTable
             Dim objConnection As New OracleConnection(m_strConnect)
+            Dim objAdapter As New OracleDataAdapter(strSQL, objConnection)
 
             objConnection.Open()
-            Dim objAdapter As New OracleDataAdapter(strSQL, objConnection)
             objAdapter.Fill(objTable)
             objConnection.Close()
 
