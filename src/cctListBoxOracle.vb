@@ -89,8 +89,8 @@ Imports ZenvaVex.Database
                     Else
                         ' Padding is counted in Shift_JIS bytes, so full-width codes line up.
                         ' For example, a width of 5 and the code "AB" (2 bytes) give "AB" plus
-                        ' 3 spaces, then "：" and the description.
-                        stDetail = stCode & Space(intDetailMaxLEN - LenB(stCode)) & "：" & .Item(1).ToString.Trim
+                        ' 3 spaces, then "：" and the description. A longer code gets no spaces.
+                        stDetail = stCode & Space(Math.Max(intDetailMaxLEN - LenB(stCode), 0)) & "：" & .Item(1).ToString.Trim
                     End If
 
                     objListItem = New clsItemList(stCode, stDetail)
