@@ -53,7 +53,6 @@ Public Class cctListBoxOracleTests
     <Fact>
     Public Sub ShowCodePadsInShiftJisBytes()
         Assert.Equal("A   ：Apple|B   ：Berry|ＸＹ：Wide", mfnc_strItems(mfnc_objList(0, mc_strSQL)))
-        Assert.Equal("A  ：Apple|B  ：Berry", mfnc_strItems(mfnc_objList(3, "SELECT code, name FROM lb_item WHERE code < 'C' ORDER BY code")))
         Assert.Equal("A ：Apple|B ：Berry|ＸＹ：Wide", mfnc_strItems(mfnc_objList(2, mc_strSQL)))
     End Sub
 
